@@ -25,11 +25,13 @@ Public Class _Default
     End Sub
 
     Protected Sub btnNovo_Click(sender As Object, e As ButtonEventArgs)
-
+        lblID.Text = ""
+        dialogMaterijal.ShowOnInit = True
     End Sub
 
     Protected Sub OnServerRowSelected(sender As Object, e As GridEventArgs)
-
+        lblID.Text = e.Arguments("data")("OrderID")
+        dialogMaterijal.ShowOnInit = True
     End Sub
 
 End Class

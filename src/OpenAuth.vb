@@ -70,3 +70,24 @@ Public Class ApplicationSignInManager
         Return New ApplicationSignInManager(context.GetUserManager(Of ApplicationUserManager)(), context.Authentication)
     End Function
 End Class
+
+Public Class EmailService
+    Implements IIdentityMessageService
+
+    ' Sends through the SMTP server and from the address in Web.config's system.net/mailSettings.
+    Public Function SendAsync(ByVal message As IdentityMessage) As Task Implements IIdentityMessageService.SendAsync
+        Dim mail As New System.Net.Mail.MailMessage() With {.Subject = message.Subject, .Body = message.Body}
+        mail.To.Add(message.Destination)
+        Return New System.Net.Mail.SmtpClient().SendMailAsync(mail)
+    End Function
+End Class
+
+' Stand-in: no SMS gateway can be reached from here, so the message is only written to the trace.
+Public Class SmsService
+    Implements IIdentityMessageService
+
+    Public Function SendAsync(ByVal message As IdentityMessage) As Task Implements IIdentityMessageService.SendAsync
+        Trace.TraceInformation("SMS to {0}: {1}", message.Destination, message.Body)
+        Return Task.FromResult(0)
+    End Function
+End Class

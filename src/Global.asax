@@ -1,0 +1,1 @@
+<%@ Application Inherits="ASPVBGrid.Global_asax" %>
