@@ -8,7 +8,7 @@ dotnet build src -nologo -v q
 pg() { runuser -u postgres -- psql -qtA -c "$1"; }
 [ "$(pg "SELECT 1 FROM pg_roles WHERE rolname = 'northwind'")" ] || pg "CREATE ROLE northwind LOGIN PASSWORD 'northwind'"
 [ "$(pg "SELECT 1 FROM pg_database WHERE datname = 'northwind'")" ] || pg "CREATE DATABASE northwind OWNER northwind"
-PGPASSWORD=northwind psql -q -h 127.0.0.1 -U northwind -d northwind -v ON_ERROR_STOP=1 -f src/App_Data/Northwind.sql 2>&1 | grep -v NOTICE || true
+PGPASSWORD=northwind PGOPTIONS=--client-min-messages=warning psql -q -h 127.0.0.1 -U northwind -d northwind -v ON_ERROR_STOP=1 -f src/App_Data/Northwind.sql
 run=$(mktemp -d)
 cat > "$run/nginx.conf" <<CONF
 daemon off;

@@ -18,6 +18,7 @@ Public Class IdentityTests
     End Sub
 
     Private Shared Function RedirectTarget(returnUrl As String) As String
+        ' Redirect resolves URLs against the application's virtual path, which no host sets here.
         AppDomain.CurrentDomain.SetData(".appVPath", "/")
         Dim context As New HttpContext(New HttpRequest("", "http://site.example/Account/Login", ""), New HttpResponse(New StringWriter()))
         IdentityHelper.RedirectToReturnUrl(returnUrl, context.Response)
