@@ -5,7 +5,7 @@ Public Class ApplicationUser
     Inherits IdentityUser
     Public Function GenerateUserIdentity(ByVal manager As ApplicationUserManager) As System.Security.Claims.ClaimsIdentity
         ' Note the authenticationType must match the one defined in CookieAuthenticationOptions.AuthenticationType
-        Dim userIdentity = manager.CreateIdentity(Me, "ApplicationCookie")
+        Dim userIdentity = manager.CreateIdentity(Me, DefaultAuthenticationTypes.ApplicationCookie)
 
         ' Add custom user claims here
         Return userIdentity

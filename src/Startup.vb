@@ -14,19 +14,19 @@ Public Class Startup
 
         ' Enable the application to use a cookie to store information for the signed in user
         app.UseCookieAuthentication(New CookieAuthenticationOptions() With {
-            .AuthenticationType = "ApplicationCookie",
+            .AuthenticationType = DefaultAuthenticationTypes.ApplicationCookie,
             .Provider = New CookieAuthenticationProvider() With {
                 .OnValidateIdentity = SecurityStampValidator.OnValidateIdentity(Of ApplicationUserManager, ApplicationUser)(TimeSpan.FromMinutes(30), Function(manager, user) user.GenerateUserIdentityAsync(manager))
             },
             .LoginPath = New PathString("/Account/Login")
         })
         ' Use a cookie to temporarily store information about a user logging in with a third party login provider
-        app.UseExternalSignInCookie("ExternalCookie")
-        app.UseTwoFactorSignInCookie("TwoFactorCookie", TimeSpan.FromMinutes(5))
+        app.UseExternalSignInCookie(DefaultAuthenticationTypes.ExternalCookie)
+        app.UseTwoFactorSignInCookie(DefaultAuthenticationTypes.TwoFactorCookie, TimeSpan.FromMinutes(5))
         ' Enables the application to remember the second login verification factor such as phone or email.
         ' Once you check this option, your second step of verification during the login process will be remembered on the device where you logged in from.
         ' This is similar to the RememberMe option when you log in.
-        app.UseTwoFactorRememberBrowserCookie("TwoFactorRememberBrowser")
+        app.UseTwoFactorRememberBrowserCookie(DefaultAuthenticationTypes.TwoFactorRememberBrowserCookie)
     End Sub
 
     Public Sub Configuration(ByVal app As IAppBuilder)
