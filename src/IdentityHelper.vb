@@ -19,12 +19,12 @@ Public Class IdentityHelper
     End Function
 
     Public Shared Function GetResetPasswordRedirectUrl(ByVal code As String, ByVal request As HttpRequest) As String
-        Dim absoluteUri = "/Account/ResetPassword?code=" & HttpUtility.UrlEncode(code)
+        Dim absoluteUri = "/Account/ResetPassword?" & CodeKey & "=" & HttpUtility.UrlEncode(code)
         Return New System.Uri(request.Url, absoluteUri).AbsoluteUri.ToString()
     End Function
 
     Public Shared Function GetUserConfirmationRedirectUrl(ByVal code As String, ByVal userId As String, ByVal request As HttpRequest) As String
-        Dim absoluteUri = "/Account/Confirm?code=" & HttpUtility.UrlEncode(code) & "&userId=" & HttpUtility.UrlEncode(userId)
+        Dim absoluteUri = "/Account/Confirm?" & CodeKey & "=" & HttpUtility.UrlEncode(code) & "&" & UserIdKey & "=" & HttpUtility.UrlEncode(userId)
         Return New System.Uri(request.Url, absoluteUri).AbsoluteUri.ToString()
     End Function
 
